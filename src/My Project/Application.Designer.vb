@@ -2,14 +2,6 @@ Namespace My
 
     Partial Friend Class MyApplication
 
-        Public Sub New()
-            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
-            Me.IsSingleInstance = False
-            Me.EnableVisualStyles = True
-            Me.SaveMySettingsOnExit = False
-            Me.ShutDownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
-        End Sub
-
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.JK_Import_KB_z_XLS_Santander.Form1
         End Sub
