@@ -1,6 +1,5 @@
 ' The program's jobs, driven through its main form as a user does, against the freshly seeded
 ' company database stand-in, in culture pl-PL.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class Testy
     Implements IDisposable
