@@ -258,11 +258,10 @@ Public Class Form1
 
                                                                     Case "Amt".ToUpper
 
-                                                                        ' CDbl parses with the current culture, so the dot
-                                                                        ' is swapped for a comma: "1234.56" becomes
-                                                                        ' "1234,56", which reads as 1234.56 only where the
-                                                                        ' comma is the decimal separator.
-                                                                        Pozycja.Kwota = CDbl(Element4.InnerText.Trim.Replace(".", ","))
+                                                                        ' camt writes the amount with a dot, so it is read
+                                                                        ' in the invariant culture: "1234.56" is 1234.56
+                                                                        ' whatever the machine's decimal separator.
+                                                                        Pozycja.Kwota = Double.Parse(Element4.InnerText.Trim, System.Globalization.CultureInfo.InvariantCulture)
                                                                         Pozycja.Waluta = Element4.GetAttribute("Ccy").Trim
 
                                                                     ' Any value other than CRDT, including an empty one

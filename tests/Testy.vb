@@ -91,7 +91,11 @@ Public Class Testy
 
     <Fact>
     Public Sub Wczytanie_XML_liczy_pozycje_a_bledny_plik_zglasza()
+        ' On a machine whose decimal separator is a dot, the amount is read the same.
+        Dim Kultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Kliknij(Okno.Button_Wczytaj_XML, Plik_XML("dobry.xml", Ntry("10.50", "CRDT", "", "a"), Ntry("20", "DBIT", "", "b")))
+        Threading.Thread.CurrentThread.CurrentCulture = Kultura
         Assert.Equal("Rozpocznij import, liczba pozycji: 2", Okno.Button_Zapisz.Text)
         Assert.True(Okno.Button_Zapisz.Enabled)
         Assert.Equal(10.5, JK_Santander_KB.Wyciagi.Wyciagi(0).Pozycje_Wyciagu(0).Kwota)
