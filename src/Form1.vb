@@ -93,6 +93,7 @@ Public Class Form1
 
         Me.Refresh()
         Dim ConnectionString As String
+        Dim Connection As System.Data.OleDb.OleDbConnection = Nothing
         ' A cancelled dialog leaves the preset pattern as FileName, so a FileName equal to the
         ' pattern means nothing was chosen.
         If Not OpenFileDialog.FileName = "*.xls" And Not OpenFileDialog.FileName = "*.xlsx" Then
@@ -119,8 +120,6 @@ Public Class Form1
                 End Using
 
 
-
-                Dim Connection As System.Data.OleDb.OleDbConnection
 
                 ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;" & _
                                    "Data Source=" & OpenFileDialog.FileName & ";Extended Properties='Excel 12.0;HDR=YES';"
@@ -156,6 +155,9 @@ Public Class Form1
 
 
             Catch ex As Exception
+                ' A failed read still closes the workbook and removes schema.ini.
+                If Connection IsNot Nothing Then Connection.Dispose()
+                Try : IO.File.Delete(OpenFileDialog.FileName.Replace(OpenFileDialog.SafeFileName, "") & "schema.ini") : Catch : End Try
                 JK_Bibliotekax_4.module_jk_progres.JK_Progres_Ukryj(JK_Progres)
                 JK_Bibliotekax_4.Module_Komunikat.JK_Komunikat(JK_Bibliotekax_4.JK_Funkcje_Graficzne._Tlo._Niebieskie, JK_Bibliotekax_4.JK_Funkcje_Graficzne._Ikona._Error, "Błąd", ex.Message, "", JK_Bibliotekax_4.JK_Funkcje_Graficzne._Button_Ikona._OK, "", JK_Bibliotekax_4.JK_Funkcje_Graficzne._Button_Ikona._Brak, True, -1, DialogResult.OK, -1, "", JK_Bibliotekax_4.JK_Funkcje_Graficzne._Button_Ikona._Brak)
             End Try
