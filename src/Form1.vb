@@ -50,6 +50,8 @@ Public Class Form1
     End Sub
 
     Private Sub Button_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Zapisz.Click
+        ' With no active register there is nowhere to write the entries to.
+        If ComboBox_Rejestr.SelectedIndex = -1 Then Exit Sub
         ' Nothing is written unless logging on to Optima succeeds.
         If JK_Import_KB_z_XLS_Santander.Module_LogowanieAutomatyczne.JK_CDN_LogowanieAutomatyczne("KB", Nothing) = False Then Exit Sub
 
