@@ -202,12 +202,9 @@ Public Class Form1
 
             Try
                 Dim PlikTekst As String = ""
-                Dim utf As System.Text.Encoding
-                utf = System.Text.Encoding.GetEncoding(65001)
-                utf = System.Text.Encoding.GetEncoding("Windows-1250")
                 ' The file is decoded as Windows-1250. This StreamReader constructor still honours
                 ' a byte order mark, so a UTF-8 file with a BOM is read as UTF-8.
-                With New System.IO.StreamReader(OpenFileDialog.FileName, utf)
+                With New System.IO.StreamReader(OpenFileDialog.FileName, System.Text.Encoding.GetEncoding("Windows-1250"))
                     PlikTekst = .ReadToEnd
                     .Close()
                 End With
