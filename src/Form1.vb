@@ -8,7 +8,7 @@ Public Class Form1
     ''' <summary>
     ''' Holds "XLS" or "XML", set when the matching load button is clicked.
     ''' </summary>
-    Public ___Co As String = "" ': Fakt wczytywania plików
+    Public _Rodzaj_Pliku As String = ""
 
     Public _load As Boolean = True
 
@@ -44,7 +44,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button_Wczytaj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Wczytaj_XLS.Click
-        ___Co = "XLS"
+        _Rodzaj_Pliku = "XLS"
         Wczytaj_XLS()
 
     End Sub
@@ -55,9 +55,10 @@ Public Class Form1
         ' Nothing is written unless logging on to Optima succeeds.
         If JK_Import_KB_z_XLS_Santander.Module_LogowanieAutomatyczne.JK_CDN_LogowanieAutomatyczne("KB", Nothing) = False Then Exit Sub
 
-        ' ___Co holds the kind of the last load started. Each loader disables the import button
-        ' first and enables it only after success, so the writer always matches the loaded data.
-        If ___Co = "XML" Then
+        ' _Rodzaj_Pliku holds the kind of the last load started. Each loader disables the import
+        ' button first and enables it only after success, so the writer always matches the loaded
+        ' data.
+        If _Rodzaj_Pliku = "XML" Then
             ' The register acronym is cut from the "[acronym] name" display text. For "[BANK1]
             ' Main", InStr finds "]" at 7 and Mid(text, 2, 5) returns "BANK1".
             JK_Santander_KB.JK_ING_KB_Dodaj_ZapisKB_XML(Mid(ComboBox_Rejestr.Text, 2, InStr(ComboBox_Rejestr.Text, "]") - 2), CInt(ComboBox_Raport.SelectedValue))
@@ -177,7 +178,7 @@ Public Class Form1
 #Region "XML"
 
     Private Sub Button_Wczytaj_XML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Wczytaj_XML.Click
-        ___Co = "XML"
+        _Rodzaj_Pliku = "XML"
         Wczytaj_XML()
     End Sub
 
