@@ -155,7 +155,6 @@ Module JK_Santander_KB
                                 JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd (exRaportyKB): " & ex.Message)
                             End Try
                         Catch ex As Exception
-                            Dim _Zwrot As Object = 0
                             JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd (exRachunki): " & ex.Message)
                             '####################
                         End Try
@@ -322,7 +321,6 @@ Module JK_Santander_KB
                                     JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd (exRaportyKB): " & ex.Message)
                                 End Try
                             Catch ex As Exception
-                                Dim _Zwrot As Object = 0
                                 JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd (exRachunki): " & ex.Message)
                                 '####################
                             End Try
