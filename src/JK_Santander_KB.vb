@@ -232,7 +232,7 @@ Module JK_Santander_KB
                                     '####################
                                     'Sprawdzamy czy Nr konta istnieje w CDN.SchematPlatnosci
                                     '####################
-                                    Dim _Nr_Kontrahenta_z_XLS As String = string.Concat(_WP.Rachunek_Klienta, "").ToString.Trim.Replace(" ", "").Replace("-", "")
+                                    Dim _Nr_Kontrahenta_z_XLS As String = (_WP.Rachunek_Klienta & "").Trim.Replace(" ", "").Replace("-", "")
                                     '####################
                                     If _Nr_Kontrahenta_z_XLS.Trim <> "" Then
                                         '####################
@@ -278,9 +278,9 @@ Module JK_Santander_KB
                                             ' The name fields receive the account number, in
                                             ' 50-character slices, because only the account is
                                             ' read from the MT940 item.
-                                            .Nazwa1 = Mid(string.Concat(_WP.Rachunek_Klienta, ""), 1, 50)
-                                            .Nazwa2 = Mid(string.Concat(_WP.Rachunek_Klienta, ""), 51, 50)
-                                            .Nazwa3 = Mid(string.Concat(_WP.Rachunek_Klienta, ""), 101, 50)
+                                            .Nazwa1 = Mid(_WP.Rachunek_Klienta & "", 1, 50)
+                                            .Nazwa2 = Mid(_WP.Rachunek_Klienta & "", 51, 50)
+                                            .Nazwa3 = Mid(_WP.Rachunek_Klienta & "", 101, 50)
 
                                         End Try
                                     Else
@@ -289,9 +289,9 @@ Module JK_Santander_KB
                                         '####################
                                         .PodTypZrodla = 1
                                         _ZapisKB.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").item("Knt_Kod = '!NIEOKREŚLONY!'")
-                                        .Nazwa1 = Mid(string.Concat(_WP.Rachunek_Klienta, ""), 1, 50)
-                                        .Nazwa2 = Mid(string.Concat(_WP.Rachunek_Klienta, ""), 51, 50)
-                                        .Nazwa3 = Mid(string.Concat(_WP.Rachunek_Klienta, ""), 101, 50)
+                                        .Nazwa1 = Mid(_WP.Rachunek_Klienta & "", 1, 50)
+                                        .Nazwa2 = Mid(_WP.Rachunek_Klienta & "", 51, 50)
+                                        .Nazwa3 = Mid(_WP.Rachunek_Klienta & "", 101, 50)
                                         '####################
                                     End If
                                     '####################
