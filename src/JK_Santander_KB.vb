@@ -54,8 +54,7 @@ Module JK_Santander_KB
                             _ZapisKB.RaportKB = JK_OPT_Sesja.CreateObject("cdn.RaportyKB").Item(" BRp_BRpID = " & _BRp_BRpID & " ")
                             '####################
                             Try
-                                Dim Definicja As Object = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item(" DDf_Symbol = '" & IIf(_R("Kwota ") > 0, "KP", "KW") & "' ")
-                                _ZapisKB.DefinicjaDokumentu = Definicja
+                                _ZapisKB.DefinicjaDokumentu = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item(" DDf_Symbol = '" & IIf(_R("Kwota ") > 0, "KP", "KW") & "' ")
                                 '####################
                                 'Sprawdzamy czy Nr konta istnieje w CDN.SchematPlatnosci
                                 '####################
@@ -227,8 +226,7 @@ Module JK_Santander_KB
                                 Try
                                     ' The enum value _1_W selects KP, and every other direction
                                     ' selects KW.
-                                    Dim Definicja As Object = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item(" DDf_Symbol = '" & IIf(_WP.Kierunek = JK_Bibliotekax_4.Module_JK_MT940.JK_MT940_Wyciagi.JK_MT940_Wyciag.JK_MT940_Pozycja_Wyciagu.Kierunek_Kwoty._1_W, "KP", "KW") & "' ")
-                                    _ZapisKB.DefinicjaDokumentu = Definicja
+                                    _ZapisKB.DefinicjaDokumentu = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item(" DDf_Symbol = '" & IIf(_WP.Kierunek = JK_Bibliotekax_4.Module_JK_MT940.JK_MT940_Wyciagi.JK_MT940_Wyciag.JK_MT940_Pozycja_Wyciagu.Kierunek_Kwoty._1_W, "KP", "KW") & "' ")
                                     '####################
                                     'Sprawdzamy czy Nr konta istnieje w CDN.SchematPlatnosci
                                     '####################
