@@ -230,11 +230,11 @@ Module JK_Santander_KB
                                     '####################
                                     'Sprawdzamy czy Nr konta istnieje w CDN.SchematPlatnosci
                                     '####################
-                                    Dim _Nr_Kontrahenta_z_XLS As String = (_WP.Rachunek_Klienta & "").Trim.Replace(" ", "").Replace("-", "")
+                                    Dim _Nr_Kontrahenta_z_XML As String = (_WP.Rachunek_Klienta & "").Trim.Replace(" ", "").Replace("-", "")
                                     '####################
-                                    If _Nr_Kontrahenta_z_XLS.Trim <> "" Then
+                                    If _Nr_Kontrahenta_z_XML.Trim <> "" Then
                                         '####################
-                                        Dim _SchematPlatnosci As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select("SPL_PodmiotTyp, SPL_PodmiotID, SPL_RachunekNr, SPL_RachunekNr0", "CDN.SchematPlatnosci", "(SPL_RachunekNr0 = N'" & _Nr_Kontrahenta_z_XLS.Replace("'", "''") & "')", "")
+                                        Dim _SchematPlatnosci As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select("SPL_PodmiotTyp, SPL_PodmiotID, SPL_RachunekNr, SPL_RachunekNr0", "CDN.SchematPlatnosci", "(SPL_RachunekNr0 = N'" & _Nr_Kontrahenta_z_XML.Replace("'", "''") & "')", "")
                                         ' An empty scheme lookup throws on Rows(0) and is handled
                                         ' by the Catch below. With duplicate account numbers, the
                                         ' first row wins.
@@ -243,13 +243,13 @@ Module JK_Santander_KB
 
                                                 Case 1
                                                     '####################
-                                                    JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("Szukam kontrahenta o Knt_KntID = " & _SchematPlatnosci.Rows(0)("SPL_PodmiotID") & " i SPL_RachunekNr0 = " & _Nr_Kontrahenta_z_XLS)
+                                                    JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("Szukam kontrahenta o Knt_KntID = " & _SchematPlatnosci.Rows(0)("SPL_PodmiotID") & " i SPL_RachunekNr0 = " & _Nr_Kontrahenta_z_XML)
                                                     .PodTypZrodla = 1
                                                     _ZapisKB.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").item(" Knt_KntID = " & _SchematPlatnosci.Rows(0)("SPL_PodmiotID") & " ")
 
                                                 Case 3
                                                     '####################
-                                                    JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("Szukam pracownika o PRE_PreID = " & _SchematPlatnosci.Rows(0)("SPL_PodmiotID") & " i SPL_RachunekNr0 = " & _Nr_Kontrahenta_z_XLS)
+                                                    JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("Szukam pracownika o PRE_PreID = " & _SchematPlatnosci.Rows(0)("SPL_PodmiotID") & " i SPL_RachunekNr0 = " & _Nr_Kontrahenta_z_XML)
                                                     ' Maps the employment ID to the employee ID. An
                                                     ' empty result throws and falls back to
                                                     ' !NIEOKREŚLONY!.
@@ -269,7 +269,7 @@ Module JK_Santander_KB
                                         Catch ex As Exception
                                             ' Any failure in the Case branches ends up here and
                                             ' assigns the unspecified customer.
-                                            JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#PBrak kontrahenta z rachunkiem " & _Nr_Kontrahenta_z_XLS & ", użyję kontrahenta !NIEOKREŚLONY!")
+                                            JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#PBrak kontrahenta z rachunkiem " & _Nr_Kontrahenta_z_XML & ", użyję kontrahenta !NIEOKREŚLONY!")
                                             '####################
                                             .PodTypZrodla = 1
                                             _ZapisKB.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").item("Knt_Kod = '!NIEOKREŚLONY!'")
@@ -293,7 +293,7 @@ Module JK_Santander_KB
                                         '####################
                                     End If
                                     '####################
-                                    .Opis = IIf(.Podmiot.ID = 1, _Nr_Kontrahenta_z_XLS & vbNewLine, "") & _WP.Opisy_Pozycji(0) & ""
+                                    .Opis = IIf(.Podmiot.ID = 1, _Nr_Kontrahenta_z_XML & vbNewLine, "") & _WP.Opisy_Pozycji(0) & ""
                                     '####################
                                     Try
                                         ' If the booking date cannot be assigned, the error is
